@@ -1,4 +1,3 @@
-Imports System.String
 Imports MichyPrima.ManilaDotNetSDK
 ''' <summary>
 ''' Shows the selected entry and removes its row after a confirmation prompt.

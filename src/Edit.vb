@@ -1,5 +1,4 @@
 Imports MichyPrima.ManilaDotNetSDK
-Imports System.String
 ''' <summary>
 ''' Shows the selected entry and rewrites its translation in the language other than the default
 ''' one.

@@ -30,6 +30,8 @@ End Class
     Public Class myMichiClass
         Inherits MichyPrima.ManilaDotNetSDK.ManilaPanelItem
 
+        Public pubShowContex As Boolean
+
         Public Sub New()
             pubShowContex = True
         End Sub
