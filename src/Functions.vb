@@ -10,7 +10,7 @@ Module Functions
   ''' </summary>
   Public Sub Main()
     Dim newMyTrans As Main
-    newMyTrans = New Main()
+    newMyTrans = My.Forms.Main
     newMyTrans.ShowDialog()
   End Sub
 
@@ -74,19 +74,19 @@ Module Functions
       End If
 
       If Not (pubdefds.Tables("dbname") Is Nothing) Then
-        pubdbName = (pubdefds.Tables("dbname").Rows(0).Item("value")).ToString
+        frontLib.pubdbName = (pubdefds.Tables("dbname").Rows(0).Item("value")).ToString
       End If
-      If pubdbName.Length < 2 Then
+      If frontLib.pubdbName.Length < 2 Then
         myDBExist = False
       End If
 
       If Not (pubdefds.Tables("dbpath") Is Nothing) Then
-        pubdbPath = (pubdefds.Tables("dbpath").Rows(0).Item("value")).ToString
+        frontLib.pubdbPath = (pubdefds.Tables("dbpath").Rows(0).Item("value")).ToString
       End If
       ' Paths of three characters or fewer, for example C:\, and the word app_path in any case are
       ' both reduced to an empty path.
-      If Not pubdbPath.Length > 3 OrElse pubdbPath.ToLower = "app_path" Then
-        pubdbPath = ""
+      If Not frontLib.pubdbPath.Length > 3 OrElse frontLib.pubdbPath.ToLower = "app_path" Then
+        frontLib.pubdbPath = ""
       End If
 
       If Not (pubdefds.Tables("like") Is Nothing) Then

@@ -17,7 +17,7 @@ Public Class DbTools
     End Property
     Public Function App_Path() As String
         Return (System.IO.Path.GetDirectoryName( _
-         System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase))
+         New Uri(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase).LocalPath))
     End Function
     Public Sub openthedbconn(ByVal parCallingFunction As String, ByRef dbconn_ok As Boolean, ByRef ErrMsg As String)
 
