@@ -132,12 +132,11 @@ Module Functions
   ''' Translates every label variable in place. The lookup key and the result share one variable, so
   ''' the key is gone after a successful lookup. A second call in the same run then no longer finds
   ''' those tables and leaves the first texts in place. Any failure, such as a missing file or
-  ''' language column, sets Errflg and stops the remaining lookups.
+  ''' language column, sets Errflg and stops the remaining lookups. Errflg is never cleared here, so
+  ''' an error that getConfig reported before still counts.
   ''' </summary>
   Public Sub getLabelLangua(ByVal defUILangua As String, ByRef Errflg As Boolean, ByRef Errmsg As String)
 
-    Errflg = False
-    Errmsg = ""
     Dim myIniFileName As String = "Langua.xml"
     Dim Languads As DataSet = New DataSet
     Try
