@@ -41,15 +41,14 @@ Public Class JobTests
   <Fact>
   Public Sub SearchShowsExactPrefixPartsAndNotFound()
     Store("Haus", "house")
+    Store("Hausboot", "houseboat")
     Store("Hochhaus", "high-rise")
     Store("Bank|Bank", "bench|bank")
     RunApp(Sub(main)
              Assert.Equal({"[Ergebnis]", "Haus = house"}, Search(main, "Haus"))
-             ' Starting with the entry comes before containing it.
-             Assert.Equal({"[Ergebnis]", "Hochhaus = high-rise"}, Search(main, "hochh"))
+             ' Words starting with the entry come before, and instead of, words containing it.
+             Assert.Equal({"[Ergebnis]", "Haus = house", "Hausboot = houseboat"}, Search(main, "hau"))
              Assert.Equal({"[Ergebnis]", "Hochhaus = high-rise"}, Search(main, "hha"))
-             Store("Hausboot", "houseboat")
-             Assert.Equal({"[Ergebnis]", "Hausboot = houseboat"}, Search(main, "hausb"))
              Assert.Equal({"[Ergebnis]", "Bank = bench", "Bank = bank"}, Search(main, "Ban"))
              Assert.Equal({"[Ergebnis]", "Der Eintrag wurde nicht gefunden! = Zebra"}, Search(main, "Zebra"))
              Assert.Empty(Shown)
