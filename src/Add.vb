@@ -69,7 +69,7 @@ Partial Public Class Add
                 If pubErrorFlg Then
                     ManilaMessageBoxHelper.MessageBoxShow(myVars.pubException, pubErrorMsg, myVars.pubOk)
                     ' The German row is removed again so the pair is not left in only one table.
-                    pubfrontLib.deldatarow(tablede, "'" & txtDEstr.Text.Replace("'", "''") & "','" & txtENstr.Text.Replace("'", "''") & "'", pubErrorMsg, pubErrorFlg)
+                    pubfrontLib.deldatarow(tablede, "de='" & txtDEstr.Text.Replace("'", "''") & "' AND en='" & txtENstr.Text.Replace("'", "''") & "'", pubErrorMsg, pubErrorFlg)
                     Exit Sub
                 End If
                 System.Windows.Forms.Cursor.Current = Cursors.Default

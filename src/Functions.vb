@@ -70,7 +70,7 @@ Module Functions
         pubavailableLangua = (pubdefds.Tables("availableLangua").Rows(0).Item("value")).ToString
       End If
       If pubavailableLangua.IndexOf(Langua) < 0 Then
-        Langua = pubavailableLangua.Substring(0, 2)
+        pubDefLangua = pubavailableLangua.Substring(0, 2)
       End If
 
       If Not (pubdefds.Tables("dbname") Is Nothing) Then

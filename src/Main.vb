@@ -76,7 +76,7 @@ Public Class Main
             Dim newForm As New Edit
 
             ' The flag is set before Show, so the new form can read it when its Load runs.
-            pubDetailFunction = True
+            pubEditFunction = True
             newForm.Show()
         ElseIf sender Is miDelete Then
             Dim newForm As New Delete
@@ -84,11 +84,12 @@ Public Class Main
             newForm.Show()
         ElseIf sender Is miAdd Then
             Dim newForm As New Add
-            pubEditFunction = True
+            pubAddFunction = True
             newForm.Show()
         ElseIf sender Is miDetails Then
             Dim newForm As New Edit
-            pubEditFunction = True
+            pubDetailFunction = True
+            newForm.Show()
         End If
 
 
@@ -168,9 +169,10 @@ Public Class Main
             pubTable = getTablename(Me.txtSearchstr.Text, pubDefLangua)
 
             ' Only the contains match (LIKE '%text%') is sent to the database, capped at TOP
-            ' pubRecordcount rows. Exact matches are then filtered from those rows in memory, so
-            ' an exact match outside the first N rows is not shown.
-            pubMainDS = pubfrontLib.getdatarows(pubTable, pubColumn, publikewhere, pubErrorMsg, pubErrorFlg)
+            ' pubRecordcount rows, shortest first: no row that contains the text is shorter than
+            ' an exact match, so exact matches are among the rows. They are then filtered from
+            ' those rows in memory.
+            pubMainDS = pubfrontLib.getdatarows(pubTable, pubColumn, publikewhere & " ORDER BY LEN(" & pubDefLangua & ")", pubErrorMsg, pubErrorFlg)
             ' Clone copies the table structure without rows, so pubTmpds starts empty and only
             ' collects the imported matches.
             pubTmpds = pubMainDS.Clone

@@ -55,11 +55,7 @@ End Class
             End Try
         End Sub
 
-        ''' <summary>
-        ''' Shadows hides the base member instead of overriding it, so a call through a
-        ''' ManilaPanelItem reference runs the base version.
-        ''' </summary>
-        Public Shadows Sub OnMouseUp(ByVal X As Integer, ByVal Y As Integer, ByVal IsSamePoint As Boolean)
+        Public Overrides Sub OnMouseUp(ByVal X As Integer, ByVal Y As Integer, ByVal IsSamePoint As Boolean)
             If pubShowContex = True Then
                 Call fillContexMenu()
                 ' Called before the menu is shown so the shared fields already describe the item
@@ -68,7 +64,7 @@ End Class
             End If
         End Sub
 
-        Public Shadows Sub OnMouseDown(ByVal X As Integer, ByVal Y As Integer, ByRef DoScroll As Boolean)
+        Public Overrides Sub OnMouseDown(ByVal X As Integer, ByVal Y As Integer, ByRef DoScroll As Boolean)
             DoScroll = True
         End Sub
 
@@ -90,7 +86,7 @@ End Class
         End Property
 
         ' Der Anzuzeigenden Text Bereitstellen im ListItem
-        Public Shadows Sub Render(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal param1 As Boolean)
+        Public Overrides Sub Render(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal param1 As Boolean)
 
             Dim myText As String
             Dim myFnt As Font
@@ -103,7 +99,8 @@ End Class
                 ' The string is converted to Single at run time, giving 10.
                 Dim x As Single = "10"
                 Dim y As Single = bounds.Y
-                g.DrawString(myText, myFnt, (New SolidBrush(Color.Black)), x, y)
+                g.DrawString(myText, myFnt, Brushes.Black, x, y)
+                myFnt.Dispose()
 
                 myText = SecondaryText
                 myFnt = New Font("Tahoma", 8, FontStyle.Regular)
@@ -112,9 +109,10 @@ End Class
                 x = "12"
                 ' Second line starts 30 pixels below the item top; with bounds.Y = 100 it is drawn
                 ' at y = 130.
-                g.DrawString(myText, myFnt, New SolidBrush(System.Drawing.Color.Black), x, y + 30)
+                g.DrawString(myText, myFnt, Brushes.Black, x, y + 30)
+                myFnt.Dispose()
 
-                g.DrawLine(New Pen(System.Drawing.Color.Gray), 0, bounds.Y, bounds.Width, bounds.Y)
+                g.DrawLine(Pens.Gray, 0, bounds.Y, bounds.Width, bounds.Y)
 
             Catch ex As Exception
 

@@ -41,7 +41,7 @@ Public Class FunctionsTests
   End Sub
 
   <Fact>
-  Public Sub GetConfigTakesTheFilesDefaultLanguageForAnAsterisk()
+  Public Sub GetConfigTakesTheFilesDefaultLanguageForAnAsteriskAndTheFirstAvailableForAnUnknownOne()
     SetConfig("defLangua", "en")
     getConfig("*", errorFlag, errorMessage)
     Assert.False(errorFlag)
@@ -49,7 +49,7 @@ Public Class FunctionsTests
     Assert.Equal({"frontdb.sdf", ""}, {frontLib.pubdbName, frontLib.pubdbPath})
     getConfig("fr", errorFlag, errorMessage)
     Assert.False(errorFlag)
-    Assert.Equal("fr", pubDefLangua)
+    Assert.Equal("de", pubDefLangua)
   End Sub
 
   <Theory>

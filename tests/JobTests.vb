@@ -46,6 +46,10 @@ Public Class JobTests
     Store("Bank|Bank", "bench|bank")
     RunApp(Sub(main)
              Assert.Equal({"[Ergebnis]", "Haus = house"}, Search(main, "Haus"))
+             ' A row draws itself: its own gray line runs across the list's full width.
+             Dim shot As New Bitmap(main.KListControl.Width, main.KListControl.Height)
+             main.KListControl.DrawToBitmap(shot, New Rectangle(Point.Empty, shot.Size))
+             Assert.Contains(Color.Gray.ToArgb(), Enumerable.Range(0, shot.Height).Select(Function(y) shot.GetPixel(shot.Width - 2, y).ToArgb()))
              ' Words starting with the entry come before, and instead of, words containing it.
              Assert.Equal({"[Ergebnis]", "Haus = house", "Hausboot = houseboat"}, Search(main, "hau"))
              Assert.Equal({"[Ergebnis]", "Hochhaus = high-rise"}, Search(main, "hha"))
@@ -86,6 +90,9 @@ Public Class JobTests
     Store("Tisch", "table")
     Store("Tisch", "table", "en")
     RunApp(Sub(main)
+             main.miAdd.PerformClick()
+             Assert.Equal({True, False}, {pubAddFunction, pubEditFunction})
+             OpenForm(Of Add)().Close()
              For Each pair In {({"Haus", "house"}), ({"Tisch", "desk"}), ({"Kopf", "table"}), ({"Fuß", ""})}
                main.btnadd.PerformClick()
                Dim add = OpenForm(Of Add)()
@@ -111,6 +118,9 @@ Public Class JobTests
              Search(main, "Haus")
              Tap(main.KListControl, 80)
              Assert.Equal("context menu", Shown.Last())
+             main.miDetails.PerformClick()
+             Assert.Equal({True, False}, {pubDetailFunction, pubEditFunction})
+             OpenForm(Of Edit)().Close()
              main.miEdit.PerformClick()
              Dim edit = OpenForm(Of Edit)()
              Assert.Equal({"[Alte Übersetzung]", "Haus = house", "[Neue Übersetzung]"}, Rows(edit.KListControl))
@@ -143,9 +153,12 @@ Public Class JobTests
   Public Sub RecordCountIsStoredAndCapsTheRows()
     Store("Hausa", "a")
     Store("Hausb", "b")
+    Store("Haus", "house")
     RunApp(Sub(main)
              main.btnRecordCnt_1.PerformClick()
-             Assert.Equal({"[Ergebnis]", "Hausa = a"}, Search(main, "haus"))
+             ' The exact match is found though more rows than the limit contain the entry.
+             Assert.Equal({"[Ergebnis]", "haus = house"}, Search(main, "haus"))
+             Assert.Equal({"[Ergebnis]", "Haus = house"}, Search(main, "hau"))
            End Sub)
     Assert.Equal("1", ConfigValue("Recordcnt"))
   End Sub

@@ -174,6 +174,7 @@ Public Class DbTools
 
             ' Error handling
         Catch ex As Exception
+            parErrMsg = ex.Message
             parErrFlg = True
 
             Return False

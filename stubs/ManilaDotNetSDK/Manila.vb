@@ -47,15 +47,15 @@ Namespace MichyPrima.ManilaDotNetSDK
     Public Property SeparatorColor As Color = Color.Silver
     Public Property Parent As KListControl
 
-    Public Sub Render(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal param1 As Boolean)
+    Public Overridable Sub Render(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal param1 As Boolean)
       g.DrawString(MainText, Parent.Font, Brushes.Black, 10, bounds.Y)
       g.DrawString(SecondaryText, Parent.Font, Brushes.Black, 12, bounds.Y + 30)
     End Sub
 
-    Public Sub OnMouseDown(ByVal X As Integer, ByVal Y As Integer, ByRef DoScroll As Boolean)
+    Public Overridable Sub OnMouseDown(ByVal X As Integer, ByVal Y As Integer, ByRef DoScroll As Boolean)
     End Sub
 
-    Public Sub OnMouseUp(ByVal X As Integer, ByVal Y As Integer, ByVal IsSamePoint As Boolean)
+    Public Overridable Sub OnMouseUp(ByVal X As Integer, ByVal Y As Integer, ByVal IsSamePoint As Boolean)
     End Sub
   End Class
 
@@ -69,7 +69,7 @@ Namespace MichyPrima.ManilaDotNetSDK
       Height = KListControl.HeadingHeight
     End Sub
 
-    Public Shadows Sub Render(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal param1 As Boolean)
+    Public Overrides Sub Render(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal param1 As Boolean)
       g.FillRectangle(Brushes.DimGray, bounds)
       Using textFont As New Font(Parent.Font.FontFamily, 12, FontStyle.Bold, GraphicsUnit.Pixel)
         g.DrawString(Text, textFont, Brushes.White, 6, bounds.Y + 2)
@@ -79,8 +79,6 @@ Namespace MichyPrima.ManilaDotNetSDK
 
   ''' <summary>
   ''' Draws its items top to bottom in YIndex order and scrolls by dragging when they don't fit.
-  ''' Items reach it as ManilaPanelItem but may shadow Render, OnMouseDown and OnMouseUp, so those
-  ''' are called late-bound on the item's own class.
   ''' </summary>
   Public Class KListControl
     Inherits Control
@@ -132,8 +130,7 @@ Namespace MichyPrima.ManilaDotNetSDK
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
       MyBase.OnPaint(e)
       For Each placed In Arrange()
-        Dim item As Object = placed.Key
-        item.Render(e.Graphics, placed.Value, False)
+        placed.Key.Render(e.Graphics, placed.Value, False)
         If placed.Key.ShowSeparator Then
           Using separator As New Pen(placed.Key.SeparatorColor)
             e.Graphics.DrawLine(separator, 0, placed.Value.Bottom - 1, Width, placed.Value.Bottom - 1)
@@ -150,8 +147,7 @@ Namespace MichyPrima.ManilaDotNetSDK
       pressOffset = scrollOffset
       scrolling = False
       If pressed Is Nothing Then Exit Sub
-      Dim item As Object = pressed
-      item.OnMouseDown(e.X, e.Y, scrolling)
+      pressed.OnMouseDown(e.X, e.Y, scrolling)
     End Sub
 
     Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
@@ -165,7 +161,7 @@ Namespace MichyPrima.ManilaDotNetSDK
 
     Protected Overrides Sub OnMouseUp(ByVal e As MouseEventArgs)
       MyBase.OnMouseUp(e)
-      Dim item As Object = pressed
+      Dim item As ManilaPanelItem = pressed
       pressed = Nothing
       scrolling = False
       If item IsNot Nothing Then item.OnMouseUp(e.X, e.Y, e.Location = pressPoint)

@@ -55,11 +55,12 @@ Namespace System.Data.SqlServerCe
     End Sub
 
     ''' <summary>
-    ''' Rewrites the two T-SQL forms that SQLite lacks: SELECT TOP (n) ... becomes SELECT ... LIMIT n,
-    ''' and DELETE table WHERE ... becomes DELETE FROM table WHERE ....
+    ''' Rewrites the T-SQL forms that SQLite lacks: SELECT TOP (n) ... becomes SELECT ... LIMIT n,
+    ''' DELETE table WHERE ... becomes DELETE FROM table WHERE ..., and ORDER BY LEN( becomes ORDER BY length(.
     ''' </summary>
     Public Sub New(ByVal commandText As String, ByVal connection As SqlCeConnection)
       Dim sql As String = Regex.Replace(commandText, "^\s*SELECT\s+TOP\s*\(\s*(\d+)\s*\)\s*(.*)$", "SELECT $2 LIMIT $1", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+      sql = Regex.Replace(sql, "\bORDER\s+BY\s+LEN\(", "ORDER BY length(", RegexOptions.IgnoreCase)
       Sqlite.CommandText = Regex.Replace(sql, "^\s*DELETE\s+(?!FROM\b)", "DELETE FROM ", RegexOptions.IgnoreCase)
       Sqlite.Connection = connection.Sqlite
     End Sub
