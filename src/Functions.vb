@@ -9,9 +9,7 @@ Module Functions
   ''' ShowDialog blocks until the main form closes, and the program ends when Main returns.
   ''' </summary>
   Public Sub Main()
-    Dim newMyTrans As Main
-    newMyTrans = My.Forms.Main
-    newMyTrans.ShowDialog()
+    My.Forms.Main.ShowDialog()
   End Sub
 
   ''' <summary>
@@ -98,8 +96,6 @@ Module Functions
         pubRecordcount = CInt((pubdefds.Tables("Recordcnt").Rows(0).Item("value")).ToString)
       End If
 
-      Dim xmlConfig As XmlDocument = New XmlDocument()
-
       ' The short database name is reported only after all other settings are read, so they stay
       ' loaded even when Errflg is set.
       If Not myDBExist Then
@@ -119,7 +115,7 @@ Module Functions
     Try
       ' Lower-cased first letter plus language, in brackets: Haus with en gives [h_en]. An empty
       ' Searchstr throws, which shows a message and returns an empty string.
-      Return "[" & Searchstr.ToLower.Substring(0, 1).ToLower & "_" & Languastr & "]"
+      Return "[" & Searchstr.ToLower.Substring(0, 1) & "_" & Languastr & "]"
     Catch ex As Exception
       ManilaMessageBoxHelper.MessageBoxShow("Fehler", ex.Message, "OK")
       Return ""

@@ -30,7 +30,7 @@ Module myVars
   ''' <summary>
   ''' Page size used until a Recordcnt value in Config.xml replaces it.
   ''' </summary>
-  Public pubRecordcount As Integer = CInt("10")
+  Public pubRecordcount As Integer = 10
   Public pubDefLangua, pubUIDefLangua, pubavailableLangua As String
   ''' <summary>
   ''' getConfig reads its own literal file name, so changing this constant alone does not change

@@ -88,28 +88,21 @@ End Class
         ' Der Anzuzeigenden Text Bereitstellen im ListItem
         Public Overrides Sub Render(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal param1 As Boolean)
 
-            Dim myText As String
             Dim myFnt As Font
-            Dim TextSize As SizeF
 
             Try
-                myText = MainText
                 myFnt = New Font("Tahoma", 9, FontStyle.Underline)
-                TextSize = g.MeasureString(MainText, myFnt)
-                ' The string is converted to Single at run time, giving 10.
-                Dim x As Single = "10"
+                Dim x As Single = 10
                 Dim y As Single = bounds.Y
-                g.DrawString(myText, myFnt, Brushes.Black, x, y)
+                g.DrawString(MainText, myFnt, Brushes.Black, x, y)
                 myFnt.Dispose()
 
-                myText = SecondaryText
                 myFnt = New Font("Tahoma", 8, FontStyle.Regular)
-                TextSize = g.MeasureString(SecondaryText, myFnt)
 
-                x = "12"
+                x = 12
                 ' Second line starts 30 pixels below the item top; with bounds.Y = 100 it is drawn
                 ' at y = 130.
-                g.DrawString(myText, myFnt, Brushes.Black, x, y + 30)
+                g.DrawString(SecondaryText, myFnt, Brushes.Black, x, y + 30)
                 myFnt.Dispose()
 
                 g.DrawLine(Pens.Gray, 0, bounds.Y, bounds.Width, bounds.Y)

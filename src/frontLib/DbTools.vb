@@ -272,7 +272,7 @@ Public Class DbTools
         Catch ex As Exception
             parErrFlg = True
             parErrMsg = ex.Message
-            Return "0"
+            Return 0
 
         Finally
             If Not mycmd Is Nothing Then
