@@ -41,17 +41,16 @@ Module Functions
     Errmsg = ""
 
     Dim myDBExist As Boolean
-    Dim myIniFileName As String = "Config.xml"
     myDBExist = True
 
-    Dim pubdefds = New DataSet
+    Dim configds = New DataSet
 
     Try
-      pubdefds.ReadXml(pubfrontLib.App_Path & "\" & myIniFileName)
+      configds.ReadXml(pubfrontLib.App_Path & "\" & pubIniFileName)
       'Docfiles
-      If Not (pubdefds.Tables("defLangua") Is Nothing) Then
+      If Not (configds.Tables("defLangua") Is Nothing) Then
         ' Only row 0 counts; an empty table throws and is reported through Errmsg.
-        pubDefLangua = (pubdefds.Tables("defLangua").Rows(0).Item("value")).ToString
+        pubDefLangua = (configds.Tables("defLangua").Rows(0).Item("value")).ToString
       End If
       ' An asterisk or Nothing selects the default language from the file.
       If Langua = "*" OrElse Langua Is Nothing Then
@@ -61,25 +60,25 @@ Module Functions
       If Not Langua = pubDefLangua Then
         pubDefLangua = Langua
       End If
-      If Not (pubdefds.Tables("defUILangua") Is Nothing) Then
-        pubUIDefLangua = (pubdefds.Tables("defUILangua").Rows(0).Item("value")).ToString
+      If Not (configds.Tables("defUILangua") Is Nothing) Then
+        pubUIDefLangua = (configds.Tables("defUILangua").Rows(0).Item("value")).ToString
       End If
-      If Not (pubdefds.Tables("availableLangua") Is Nothing) Then
-        pubavailableLangua = (pubdefds.Tables("availableLangua").Rows(0).Item("value")).ToString
+      If Not (configds.Tables("availableLangua") Is Nothing) Then
+        pubavailableLangua = (configds.Tables("availableLangua").Rows(0).Item("value")).ToString
       End If
       If pubavailableLangua.IndexOf(Langua) < 0 Then
         pubDefLangua = pubavailableLangua.Substring(0, 2)
       End If
 
-      If Not (pubdefds.Tables("dbname") Is Nothing) Then
-        frontLib.pubdbName = (pubdefds.Tables("dbname").Rows(0).Item("value")).ToString
+      If Not (configds.Tables("dbname") Is Nothing) Then
+        frontLib.pubdbName = (configds.Tables("dbname").Rows(0).Item("value")).ToString
       End If
       If frontLib.pubdbName.Length < 2 Then
         myDBExist = False
       End If
 
-      If Not (pubdefds.Tables("dbpath") Is Nothing) Then
-        frontLib.pubdbPath = (pubdefds.Tables("dbpath").Rows(0).Item("value")).ToString
+      If Not (configds.Tables("dbpath") Is Nothing) Then
+        frontLib.pubdbPath = (configds.Tables("dbpath").Rows(0).Item("value")).ToString
       End If
       ' Paths of three characters or fewer, for example C:\, and the word app_path in any case are
       ' both reduced to an empty path.
@@ -87,13 +86,13 @@ Module Functions
         frontLib.pubdbPath = ""
       End If
 
-      If Not (pubdefds.Tables("like") Is Nothing) Then
+      If Not (configds.Tables("like") Is Nothing) Then
         ' CBool accepts True, False or numeric text; anything else throws and leaves Recordcnt
         ' unread.
-        pubAllowedLike = CBool((pubdefds.Tables("like").Rows(0).Item("value")).ToString)
+        pubAllowedLike = CBool((configds.Tables("like").Rows(0).Item("value")).ToString)
       End If
-      If Not (pubdefds.Tables("Recordcnt") Is Nothing) Then
-        pubRecordcount = CInt((pubdefds.Tables("Recordcnt").Rows(0).Item("value")).ToString)
+      If Not (configds.Tables("Recordcnt") Is Nothing) Then
+        pubRecordcount = CInt((configds.Tables("Recordcnt").Rows(0).Item("value")).ToString)
       End If
 
       ' The short database name is reported only after all other settings are read, so they stay
@@ -107,7 +106,7 @@ Module Functions
       Errmsg = ex.Message
     Finally
       ' Runs on success and on failure, so the dataset is always passed to cleanup.
-      pubfrontLib.CleanupDataSet(pubdefds)
+      pubfrontLib.CleanupDataSet(configds)
     End Try
   End Sub
 

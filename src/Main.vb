@@ -421,7 +421,7 @@ nothingFound:
     Private Sub btnChangeEN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnChangeDE.Click, btnChangeEN.Click
 
         Try
-            doc.Load(pubfrontLib.App_Path() & "\Config.xml")
+            doc.Load(pubfrontLib.App_Path() & "\" & pubIniFileName)
 
             xn = doc.SelectSingleNode("configuration/defUILangua")
 
@@ -436,7 +436,7 @@ nothingFound:
                 End If
                 ' Config.xml is written only when the node exists. If the node is missing, the
                 ' in-memory setting is not changed either.
-                doc.Save(pubfrontLib.App_Path() & "\Config.xml")
+                doc.Save(pubfrontLib.App_Path() & "\" & pubIniFileName)
 
 
             End If
@@ -461,7 +461,7 @@ nothingFound:
     Private Sub btnRecordCnt_1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRecordCnt_1.Click, btnRecordCnt_5.Click, btnRecordCnt_10.Click, btnRecordCnt_20.Click
 
         Try
-            doc.Load(pubfrontLib.App_Path() & "\Config.xml")
+            doc.Load(pubfrontLib.App_Path() & "\" & pubIniFileName)
 
             xn = doc.SelectSingleNode("configuration/Recordcnt")
 
@@ -479,7 +479,7 @@ nothingFound:
                     xn.Attributes("value").InnerXml = "20"
                     pubRecordcount = 20
                 End If
-                doc.Save(pubfrontLib.App_Path() & "\Config.xml")
+                doc.Save(pubfrontLib.App_Path() & "\" & pubIniFileName)
             End If
 
             checkRecordcnt(pubRecordcount)
@@ -495,7 +495,7 @@ nothingFound:
     Private Sub btnLikeYes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLikeNo.Click, btnLikeYes.Click
 
         Try
-            doc.Load(pubfrontLib.App_Path() & "\Config.xml")
+            doc.Load(pubfrontLib.App_Path() & "\" & pubIniFileName)
 
             xn = doc.SelectSingleNode("configuration/like")
 
@@ -507,7 +507,7 @@ nothingFound:
                     pubAllowedLike = False
                     xn.Attributes("value").InnerXml = "False"
                 End If
-                doc.Save(pubfrontLib.App_Path() & "\Config.xml")
+                doc.Save(pubfrontLib.App_Path() & "\" & pubIniFileName)
             End If
 
             checkAllowedLike(pubAllowedLike)

@@ -32,11 +32,7 @@ Module myVars
   ''' </summary>
   Public pubRecordcount As Integer = 10
   Public pubDefLangua, pubUIDefLangua, pubavailableLangua As String
-  ''' <summary>
-  ''' getConfig reads its own literal file name, so changing this constant alone does not change
-  ''' which settings file is loaded.
-  ''' </summary>
-  Public Const priIniFileName As String = "Config.xml"
+  Public Const pubIniFileName As String = "Config.xml"
   ''' <summary>
   ''' checksearchstr tests only the first character of a search entry against this set, so digits,
   ''' German umlauts and these symbols may still appear later in the entry.
