@@ -134,13 +134,13 @@ Public Class Main
         pubSip.Hide()
 
         Dim zaehler As Integer = 0
-        Dim targetLangua As String = ""
+        Dim translations As String = ""
         Dim sortColumn As String = "de"
         Dim id As Integer = 0
-        Dim searchstr As String
-        Dim strGerman() As String
-        Dim strEnglisch() As String
-        Dim allowe As Integer = 0
+        Dim fieldIdstr As String
+        Dim strSource() As String
+        Dim strTarget() As String
+        Dim partIndex As Integer = 0
 
         ' Invalid input leaves before the try, so the wait cursor is never set and the list stays
         ' cleared.
@@ -201,14 +201,14 @@ Public Class Main
                     For i2 = 0 To pubTmpds.Tables(0).Rows.Count - 1
                         ' All exact matches are joined into a single panel, one translation per
                         ' line. The id shown is taken from the first row only.
-                        targetLangua = targetLangua & pubTmpds.Tables(0).Rows(i2).Item(1).ToString.Trim & Chr(13) & Chr(10)
+                        translations = translations & pubTmpds.Tables(0).Rows(i2).Item(1).ToString.Trim & Chr(13) & Chr(10)
                     Next
-                    searchstr = CType(pubTmpds.Tables(0).Rows(0).Item(2), String)
+                    fieldIdstr = CType(pubTmpds.Tables(0).Rows(0).Item(2), String)
 
 
 
                     id += 1
-                    Functions.addPannel(id, Me.txtSearchstr.Text, targetLangua, searchstr, KListControl, 0, True, True)
+                    Functions.addPannel(id, Me.txtSearchstr.Text, translations, fieldIdstr, KListControl, 0, True, True)
 
                 Else
 
@@ -239,27 +239,27 @@ searchlike:
                             For i2 = 0 To pubTmpds.Tables(0).Rows.Count - 1
 
 
-                                searchstr = CType(pubTmpds.Tables(0).Rows(i2).Item(2), String)
+                                fieldIdstr = CType(pubTmpds.Tables(0).Rows(i2).Item(2), String)
 
 
                                 'prüfen, ob trennzeichen vorhanden ist
                                 If pubTmpds.Tables(0).Rows(i2).Item(0).ToString.IndexOf("|") >= 0 Then
 
-                                    allowe = 0
+                                    partIndex = 0
 
-                                    strGerman = pubTmpds.Tables(0).Rows(i2).Item(0).ToString.Trim.Split("|"c)
-                                    strEnglisch = pubTmpds.Tables(0).Rows(i2).Item(1).ToString.Trim.Split("|"c)
+                                    strSource = pubTmpds.Tables(0).Rows(i2).Item(0).ToString.Trim.Split("|"c)
+                                    strTarget = pubTmpds.Tables(0).Rows(i2).Item(1).ToString.Trim.Split("|"c)
 
-                                    If strGerman.Length = strEnglisch.Length Then
+                                    If strSource.Length = strTarget.Length Then
 
 
-                                        For Each item As String In strGerman
+                                        For Each item As String In strSource
 
                                             id += 1
 
-                                            Functions.addPannel(id, item.Trim, strEnglisch(allowe).Trim, searchstr, KListControl, 0, True, True)
+                                            Functions.addPannel(id, item.Trim, strTarget(partIndex).Trim, fieldIdstr, KListControl, 0, True, True)
 
-                                            allowe += 1
+                                            partIndex += 1
                                         Next
 
                                         ' Skips the whole-row panel, because this row was already
@@ -272,7 +272,7 @@ searchlike:
 
                                 id += 1
 
-                                Functions.addPannel(id, pubTmpds.Tables(0).Rows(i2).Item(0).ToString.Trim, pubTmpds.Tables(0).Rows(i2).Item(1).ToString.Trim, searchstr, KListControl, 0, True, True)
+                                Functions.addPannel(id, pubTmpds.Tables(0).Rows(i2).Item(0).ToString.Trim, pubTmpds.Tables(0).Rows(i2).Item(1).ToString.Trim, fieldIdstr, KListControl, 0, True, True)
 
                             Next
 
